@@ -446,6 +446,32 @@ Module modYA0302
 
         Return ""
     End Function
+
+    Public Sub Main()
+        If fncStartUp() = True Then Application.Run(frmYA0302)
+    End Sub
+
+    ''' <summary>
+    ''' Sub Main's start-up short of the window: settings, database, and the colour names of name
+    ''' master 5 in gdtbColor. Shows fncInitDB's message and returns False when it gives one.
+    ''' </summary>
+    Public Function fncStartUp() As Boolean
+        Dim strMSG As String
+        Dim adpColor As System.Data.OracleClient.OracleDataAdapter
+
+        gobjCommDB = New clsCommDB.mclsCommDB
+        If fncStartMain() = False Then Return False
+        strMSG = fncInitDB()
+        If strMSG <> "" Then
+            MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
+        End If
+        adpColor = New System.Data.OracleClient.OracleDataAdapter("SELECT SUB AS CD, NM FROM SNAME WHERE KAISYA = :KAISYA AND MAIN = 5", gobjCommDB.mcnnMate)
+        adpColor.SelectCommand.Parameters.AddWithValue("KAISYA", gintIni会社)
+        gdtbColor = New DataTable
+        adpColor.Fill(gdtbColor)
+        Return True
+    End Function
 #End Region
 #Region "入力関連処理"
     Public Sub subClearT(ByRef udtT As clsSITZ.ClsSITZ.Data_T)
