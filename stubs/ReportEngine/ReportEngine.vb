@@ -75,6 +75,7 @@ Public Class Viewer
         Me.ReadOnly = True
         ScrollBars = ScrollBars.Both
         WordWrap = False
+        TabStop = False
         Font = New Drawing.Font(Drawing.FontFamily.GenericMonospace, 10)
     End Sub
 
