@@ -730,10 +730,10 @@ Module modYA0302
             ' KOSU 3 and DKEIN 1500 become -3 and -1500. Slip totals are negated the same way on
             ' every row.
             If intKubun = 2 Or intKubun = 12 Then
-                dr("KOSU") = -1 * CInt(dr("KOSU"))
+                dr("KOSU") = -1 * CDec(dr("KOSU"))
                 dr("DKEIN") = -1 * CDec(dr("DKEIN"))
                 dr("UKEIN") = -1 * CDec(dr("UKEIN"))
-                dr("TKOSU") = -1 * CInt(dr("TKOSU"))
+                dr("TKOSU") = -1 * CDec(dr("TKOSU"))
                 dr("TDKEIN") = -1 * CDec(dr("TDKEIN"))
                 dr("TUKEIN") = -1 * CDec(dr("TUKEIN"))
             End If

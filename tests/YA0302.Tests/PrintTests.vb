@@ -12,10 +12,13 @@ Public Class PrintTests
         Assert.Contains("-3900.00", strText)
         Assert.Contains("合計数量:-2", strText)
 
-        subExec("INSERT INTO SNAME VALUES (1, 999, 49, ' ', 1, 0)", "INSERT INTO SNAME VALUES (1, 999, 50, ' ', 1, 0)")
+        subExec("INSERT INTO SNAME VALUES (1, 999, 49, ' ', 1, 0)", "INSERT INTO SNAME VALUES (1, 999, 50, ' ', 1, 0)",
+                "UPDATE SITZM SET KOSU = 1.5 WHERE KUBN = 2", "UPDATE SITZT SET TKOSU = 1.5 WHERE KUBN = 2")
         Assert.Equal("", fncInitDB())
         Assert.True(fncPrintYes(fncMakePrintSQL(1)))
         Assert.Contains("レッド", frmView.Viewer1.Text)
+        Assert.Contains("-1.50   1950.00", frmView.Viewer1.Text)
+        Assert.Contains("合計数量:-1.50", frmView.Viewer1.Text)
         Assert.DoesNotContain("Mサイズ", frmView.Viewer1.Text)
     End Sub
 
