@@ -507,7 +507,7 @@ Module modYA0302
 #End Region
 #Region "印刷処理"
     Public Function fncPrint(ByVal CntFP As cntFkeyPanel.cntFkeyPanel, ByVal strSQL As String) As Boolean
-        Dim lngCNT As Integer = -1
+        Dim intCNT As Integer = -1
         Dim rpt As rptSITZ
         Dim strMsg As String = ""
 
@@ -520,14 +520,14 @@ Module modYA0302
 
         ' The table is created once and kept in the module for later calls.
         If gdtbPrint Is Nothing Then gdtbPrint = New DataTable
-        lngCNT = gobjSITZ.FncSQL_DataTable_EXEC(strSQL, gdtbPrint)
+        intCNT = gobjSITZ.FncSQL_DataTable_EXEC(strSQL, gdtbPrint)
         ' Zero rows shows a message. A negative count means the query failed and returns False
         ' without a message.
-        If lngCNT = 0 Then
+        If intCNT = 0 Then
             strMsg = "印刷する伝票はありません。"
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
-        ElseIf lngCNT < 0 Then
+        ElseIf intCNT < 0 Then
             Return False
         End If
 
