@@ -923,14 +923,9 @@ Module modYA0302
     ''' an empty string.
     ''' </summary>
     Public Function TrimCrLf(ByVal strSorce As String) As String
-        Dim strWK As String
-        Dim strWK2 As String
-
         If strSorce Is Nothing OrElse strSorce = "" Then Return ""
 
-        strWK = "" & strSorce
-        strWK2 = Replace(strWK, vbCr, "")
-        Return Replace(strWK2, vbLf, "")
+        Return Replace(Replace(strSorce, vbCr, ""), vbLf, "")
 
     End Function
 
