@@ -2,11 +2,11 @@ Namespace Global.clsCommDB
     Public Module clsCommDB
         Public gdtbColor As DataTable = Nothing                                                 ''//色名称 (CD, NM)
 
-        ''' <summary>NM of the row whose CD is intCD, "" when there is none.</summary>
-        Public Function fncGetNM_MyTable(ByVal dtbTable As DataTable, ByVal intCD As Object) As String
+        ''' <summary>NM of the row whose CD is objCD, "" when there is none.</summary>
+        Public Function fncGetNM_MyTable(ByVal dtbTable As DataTable, ByVal objCD As Object) As String
             If dtbTable Is Nothing Then Return ""
             For Each dr As DataRow In dtbTable.Rows
-                If CLng(dr("CD")) = CLng(intCD) Then Return dr("NM").ToString
+                If CLng(dr("CD")) = CLng(objCD) Then Return dr("NM").ToString
             Next
             Return ""
         End Function
