@@ -1,5 +1,5 @@
 ' Parts that this program only creates and hands the connection; their screens and queries are not
-' part of this program's jobs.
+' used here.
 Namespace Global.clsTANTO
     Public Class mclsTANTO
         Inherits clsCommDB.mclsDBParts
